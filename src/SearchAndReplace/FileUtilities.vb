@@ -234,18 +234,19 @@ ByVal nSize As Integer) As Integer
         Try
             ClearLastError()
             'Need to handle UTF-8 and UTF-16
-            ReDim bytes(GetFileSize(strFileName))
+            ReDim bytes(GetFileSize(strFileName) - 1)
             FS = New FileStream(strFileName, FileMode.Open)
             FS.Read(bytes, 0, GetFileSize(strFileName))
             FS.Close()
             ' Bytes EF BB BF mean UTF-8 and FF FE means UTF-16; anything else falls back to the
             ' ANSI code page. The decoded text keeps the byte-order mark as its first character,
-            ' so writing it back with the same encoding writes the mark again. And does not
-            ' short-circuit, so a file under two bytes indexes past the array, lands in the Catch
-            ' and returns "" with the last error set.
+            ' so writing it back with the same encoding writes the mark again. A UTF-16 file must
+            ' also end in a zero byte, the high byte of its last character. And does not
+            ' short-circuit, so a file under three bytes indexes past the array, lands in the
+            ' Catch and returns "" with the last error set.
             If bytes(0) = &HEF And bytes(1) = &HBB And bytes(2) = &HBF Then
                 tmpEncoding = System.Text.Encoding.UTF8
-            ElseIf bytes(0) = &HFF And bytes(1) = &HFE And bytes(bytes.Length - 2) = &H0 And bytes(bytes.Length - 2) = &H0 Then
+            ElseIf bytes(0) = &HFF And bytes(1) = &HFE And bytes(bytes.Length - 1) = &H0 Then
                 tmpEncoding = System.Text.Encoding.Unicode
             End If
             m_encEncoding = tmpEncoding
