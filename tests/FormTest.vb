@@ -91,14 +91,13 @@ Public MustInherit Class FormTest
     End Function
 
     ''' <summary>Handles the window's messages until the condition holds or the seconds are over.</summary>
-    Protected Shared Function PumpUntil(ByVal objCondition As Func(Of Boolean), ByVal dblSeconds As Double) As Boolean
+    Protected Shared Sub PumpUntil(ByVal objCondition As Func(Of Boolean), ByVal dblSeconds As Double)
         Dim datEnd As Date = Now.AddSeconds(dblSeconds)
         Do Until objCondition() OrElse Now > datEnd
             System.Windows.Forms.Application.DoEvents()
             Threading.Thread.Sleep(20)
         Loop
-        Return objCondition()
-    End Function
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         F.Close()
