@@ -44,6 +44,33 @@ Public Class ReplaceTests
     End Sub
 
     <Fact>
+    Public Sub Simple_AFolderThatCannotBeListedIsSkipped_AndTheRunEnds()
+        WriteFile(Path.Combine("sub1", "a.txt"), "world")
+        WriteFile(Path.Combine("sub2", "a.txt"), "world")
+        ' The folder that is not yet done goes away while the other one is being done.
+        AddHandler F.txtStatusMessage.TextChanged,
+            Sub()
+                For Each strName In {"sub1", "sub2"}
+                    If F.txtStatusMessage.Text.Contains(strName) Then Directory.Delete(Path.Combine(Folder, If(strName = "sub1", "sub2", "sub1")), True)
+                Next
+            End Sub
+        F.chkSubDir.CheckState = CheckState.Checked
+        Dim strStatus As String = Nothing
+        Assert.StartsWith("Could not read " & Path.Combine(Folder, "sub"), MessageDuring(Sub() strStatus = Run("world", "there")))
+        Assert.Equal("Updated: 1 files.", strStatus)
+        Assert.True(F.cmdExecute.Enabled)
+        Assert.False(F.cmdAbort.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub Simple_ReadsOfAFileThatCannotBeOpenedGiveAnEmptyText()
+        Dim objFiles As New SearchAndReplace.FileUtilities
+        Dim strMissing As String = Path.Combine(Folder, "missing.txt")
+        Assert.Equal("", objFiles.GetFileString(strMissing))
+        Assert.Equal("", objFiles.GetFirstBytesFromFile(strMissing, 4))
+    End Sub
+
+    <Fact>
     Public Sub Simple_PathThatDoesNotExistChangesNothing()
         F.txtPath.Text = Path.Combine(Folder, "missing")
         F.cmdExecute.PerformClick()

@@ -123,12 +123,12 @@ ByVal nSize As Integer) As Integer
     End Structure
     Private Declare Function SHGetPathFromIDList Lib "shell32.dll" _
        Alias "SHGetPathFromIDListA" _
-       (ByVal pidl As Integer, _
+       (ByVal pidl As IntPtr, _
        ByVal pszPath As String) As Integer
     Private Declare Function SHGetSpecialFolderLocation Lib "shell32.dll" _
        (ByVal hWndOwner As Integer, _
        ByVal nFolder As Integer, _
-       ByRef pidl As ITEMIDLIST) As Integer
+       ByRef pidl As IntPtr) As Integer
 
 
     ''' <summary>
@@ -210,11 +210,11 @@ ByVal nSize As Integer) As Integer
     Public Function GetSpecialPath(ByRef CSIDL As Integer) As String
         ClearLastError()
         Dim intRetval As Integer, strBuffer As String
-        Dim uidl As ITEMIDLIST
+        Dim uidl As IntPtr
         intRetval = SHGetSpecialFolderLocation(100, CSIDL, uidl)
         If intRetval = NOERROR Then
             strBuffer = Space(512)
-            intRetval = SHGetPathFromIDList(uidl.mkid.cb, strBuffer)
+            intRetval = SHGetPathFromIDList(uidl, strBuffer)
             ' The path ends at the first NUL, not at the end of the 512-character buffer.
             GetSpecialPath = Left(strBuffer, InStr(strBuffer, _
               Chr(0)) - 1)
@@ -253,7 +253,7 @@ ByVal nSize As Integer) As Integer
             GetFileString = tmpEncoding.GetString(bytes)
         Catch
             SetLastError(Err)
-            FS.Close()
+            If Not FS Is Nothing Then FS.Close()
             GetFileString = ""
         End Try
     End Function
@@ -330,7 +330,7 @@ ByVal nSize As Integer) As Integer
             GetFirstBytesFromFile = tmpEncoding.GetString(bytes)
         Catch
             SetLastError(Err)
-            FS.Close()
+            If Not FS Is Nothing Then FS.Close()
             GetFirstBytesFromFile = ""
         End Try
 
@@ -403,9 +403,12 @@ ByVal nSize As Integer) As Integer
                     ' The extra parentheses pass a copy, so the ByRef parameter never writes back
                     ' into the loop variable.
                     lstFilesInDir = GetAllFileName((strTemp))
-                    For j = 0 To lstFilesInDir.Count - 1
-                        lstAllFiles.Add(lstFilesInDir.GetByIndex(j), lstFilesInDir.GetByIndex(j))
-                    Next
+                    ' A subfolder that could not be listed has shown its message and is left out.
+                    If Not lstFilesInDir Is Nothing Then
+                        For j = 0 To lstFilesInDir.Count - 1
+                            lstAllFiles.Add(lstFilesInDir.GetByIndex(j), lstFilesInDir.GetByIndex(j))
+                        Next
+                    End If
                 Next
                 ' get all files
                 strFiles = Directory.GetFiles(strPath)
@@ -458,7 +461,7 @@ ByVal nSize As Integer) As Integer
             Dim di As DirectoryInfo
             Dim fi() As FileInfo
             Dim i As FileInfo
-            Dim lngSize As Integer
+            Dim lngSize As Long
             Dim strLargest As String
             di = New DirectoryInfo(strFolder)
             fi = di.GetFiles
@@ -466,7 +469,7 @@ ByVal nSize As Integer) As Integer
             For Each i In fi
                 If lngSize < i.Length Then
                     strLargest = i.Name
-                    lngSize = CInt(i.Length)
+                    lngSize = i.Length
                 End If
             Next
             FindLargestFile = strLargest

@@ -417,7 +417,13 @@ Partial Friend Class frmMain
         Dim objMask As FileMask
         Dim intCount As Integer
 
-        strFiles = System.IO.Directory.GetFiles(strPath)
+        Try
+            strFiles = System.IO.Directory.GetFiles(strPath)
+        Catch
+            ' A folder that cannot be listed shows a message and is skipped; the run goes on.
+            MsgBox("Could not read " & strPath)
+            GoTo EndFn
+        End Try
 
         For Each strNextFile In strFiles
 
@@ -498,8 +504,8 @@ EndFn:
 
         Try
             UpdateStatusBar("Reading: " & p_strFileName)
-            ' A read failure shows a message and skips this file only; the run goes on with the
-            ' next one.
+            ' GetFileString returns "" for a file it cannot read, so that file is left as it is;
+            ' an exception here shows a message and skips this file only.
             strBulk = FU.GetFileString(p_strFileName)
         Catch
             MsgBox("Could not read " & p_strFileName)
@@ -511,9 +517,9 @@ EndFn:
         blnNeedSave = False
 
         If SSTab1.SelectedIndex = 0 Then
-            ' This test ignores case in both modes. A file that passes is rewritten and counted
-            ' even if a case-sensitive ReplaceString leaves its text as it was.
-            If InStr(UCase(strBulk), UCase(txtFrom.Text)) > 0 Then
+            ' The test compares with or without case as ReplaceString does, so a file that passes
+            ' is rewritten and counted.
+            If InStr(1, strBulk, txtFrom.Text, If(blnIgnoreCase, CompareMethod.Text, CompareMethod.Binary)) > 0 Then
                 'String found, replace it!
                 strBulk = SU.ReplaceString(strBulk, txtFrom.Text, txtTo.Text, blnIgnoreCase)
                 blnNeedSave = True
