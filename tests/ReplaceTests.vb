@@ -71,6 +71,23 @@ Public Class ReplaceTests
     End Sub
 
     <Fact>
+    Public Sub Simple_TheSecondWindowKeepsFilesWithoutAMark_AndLeavesTextOnlyInAnotherCase()
+        Dim strA As String = WriteFile("a.txt", "HELLO")
+        Dim strB As String = WriteFile("b.txt", "say hello")
+        Using objForm As New ElraVan.SearchAndReplace.frmMain(New ElraVan.SearchAndReplace.Application)
+            objForm.Show()
+            objForm.txtPath.Text = Folder
+            objForm.txtFrom.Text = "hello"
+            objForm.txtTo.Text = "bye"
+            objForm.cmdExecute.PerformClick()
+            Assert.Equal("Updated: 1 files.", objForm.sbInfo.Panels(0).Text)
+            Assert.Contains(strB & " - Updated", objForm.txtStatusMessage.Text)
+            Assert.DoesNotContain(strA & " - Updated", objForm.txtStatusMessage.Text)
+        End Using
+        Assert.Equal(Text.Encoding.ASCII.GetBytes("say bye"), File.ReadAllBytes(strB))
+    End Sub
+
+    <Fact>
     Public Sub Simple_PathThatDoesNotExistChangesNothing()
         F.txtPath.Text = Path.Combine(Folder, "missing")
         F.cmdExecute.PerformClick()

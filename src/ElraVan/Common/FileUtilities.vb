@@ -45,8 +45,8 @@ Friend Class FileUtilities
 		Public Declare Function GetShortPathName Lib "kernel32" Alias "GetShortPathNameA" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
 		Public Declare Function GetLongPathName Lib "kernel32" Alias "GetLongPathNameA" (ByVal lpszShortPath As String, ByVal lpszLongPath As String, ByVal cchBuffer As Integer) As Integer
 		Public Declare Function GetFullPathName Lib "kernel32" Alias "GetFullPathNameA" (ByVal lpFileName As String, ByVal nBufferLength As Integer, ByVal lpBuffer As String, ByVal lpFilePart As String) As Integer
-		Public Declare Function SHGetPathFromIDList Lib "shell32.dll" Alias "SHGetPathFromIDListA" (ByVal pidl As Integer, ByVal pszPath As String) As Integer
-		Public Declare Function SHGetSpecialFolderLocation Lib "shell32.dll" Alias "SHGetSpecialFolderLocation" (ByVal hWndOwner As Integer, ByVal nFolder As Integer, ByRef pidl As ITEMIDLIST) As Integer
+		Public Declare Function SHGetPathFromIDList Lib "shell32.dll" Alias "SHGetPathFromIDListA" (ByVal pidl As IntPtr, ByVal pszPath As String) As Integer
+		Public Declare Function SHGetSpecialFolderLocation Lib "shell32.dll" Alias "SHGetSpecialFolderLocation" (ByVal hWndOwner As Integer, ByVal nFolder As Integer, ByRef pidl As IntPtr) As Integer
 	End Class
 
 #End Region
@@ -161,8 +161,9 @@ Friend Class FileUtilities
 			 Chr(&H96) & "F" & ChrW(&H10) & ChrW(&H0) & _
 			 Chr(&H96) & "F" & ChrW(&H10) & ChrW(&H0) & _
 			 Chr(&H96) & "F" & ChrW(&H10) & ChrW(&H0) & _
-			 Chr(&H96) & Chr(&H0) & Chr(&H0) & _
-			 Chr(&H97) & Chr(&H3) & Chr(&H0) & Chr(&H0) & Chr(&H0) & _
+			 Chr(&H96) & "F" & ChrW(&H10) & ChrW(&H0) & _
+			 ChrW(&H17) & "F" & ChrW(&H10) & ChrW(&H0) & ChrW(&H12) & "@" & ChrW(&H16) & ChrW(&H0) & _
+			 Chr(&H97) & "F" & ChrW(&H10) & ChrW(&H0) & ChrW(&H11) & "Z" & ChrW(&H12) & ChrW(&H0) & _
 			 Chr(&H97) & "F" & ChrW(&H10) & ChrW(&H0) & _
 			 "Rich" & Chr(&H96) & "F"
 
@@ -279,13 +280,13 @@ Friend Class FileUtilities
 		ClearLastError()
 
 		Dim strPath As String
-		Dim idl As ITEMIDLIST
+		Dim idl As IntPtr
 		Dim fResult As Integer
 
 		fResult = NativeMethods.SHGetSpecialFolderLocation(100, p_intCSIDL, idl)
 		If fResult = NOERROR Then
 			strPath = Space(512)
-			fResult = NativeMethods.SHGetPathFromIDList(idl.mkid.cb, strPath)
+			fResult = NativeMethods.SHGetPathFromIDList(idl, strPath)
 			Return Left(strPath, InStr(strPath, vbNullChar, CompareMethod.Binary) - 1)
 		Else
 			Return String.Empty
@@ -306,7 +307,9 @@ Friend Class FileUtilities
 			ElseIf pbytFirstBytes(0) = &HFF AndAlso pbytFirstBytes(1) = &HFE Then
 				Return System.Text.Encoding.Unicode
 			Else
-				Return System.Text.Encoding.Default
+				' Where the default is UTF-8, which carries a mark, a file without one reads and
+				' writes as UTF-8 without a mark, so GetFileString skips nothing of it.
+				Return If(System.Text.Encoding.Default.CodePage = 65001, New System.Text.UTF8Encoding(False), System.Text.Encoding.Default)
 			End If
 
 		Catch ex As Exception
@@ -607,8 +610,7 @@ Friend Class FileUtilities
 		Try
 			If String.IsNullOrEmpty(p_strPath) Then Return True
 			Dim strUpTreeStructure As String = Left(p_strPath, InStrRev(p_strPath, "\", Len(p_strPath) - 1))
-			If String.IsNullOrEmpty(strUpTreeStructure) Then Return True
-			If Not System.IO.Directory.Exists(strUpTreeStructure) AndAlso Not CreateTree(strUpTreeStructure) Then Return False
+			If Not String.IsNullOrEmpty(strUpTreeStructure) AndAlso Not System.IO.Directory.Exists(strUpTreeStructure) AndAlso Not CreateTree(strUpTreeStructure) Then Return False
 			System.IO.Directory.CreateDirectory(p_strPath)
 			Return True
 		Catch

@@ -494,7 +494,7 @@ Friend Class frmMain
 
                 blnChanged = False
                 If p_ReplaceMode = ReplaceMode.Simple Then
-                    If InStr(UCase(strText), UCase(p_strFrom)) > 0 Then
+                    If InStr(1, strText, p_strFrom, If(m_blnIgnoreCase, CompareMethod.Text, CompareMethod.Binary)) > 0 Then
                         strText = ElraVan.Common.StringUtilities.ReplaceString(strText, p_strFrom, p_strTo, m_blnIgnoreCase)
                         blnChanged = True
                     End If
