@@ -112,15 +112,6 @@ ByVal nSize As Integer) As Integer
        ByVal nBufferLength As Integer, _
        ByVal lpBuffer As String, _
        ByVal lpFilePart As String) As Integer
-    <StructLayout(LayoutKind.Sequential)> _
-    Private Structure SHITEMID
-        Dim cb As Integer
-        Dim abID As Byte
-    End Structure
-    <StructLayout(LayoutKind.Sequential)> _
-    Private Structure ITEMIDLIST
-        Dim mkid As SHITEMID
-    End Structure
     Private Declare Function SHGetPathFromIDList Lib "shell32.dll" _
        Alias "SHGetPathFromIDListA" _
        (ByVal pidl As IntPtr, _

@@ -53,18 +53,6 @@ Friend Class FileUtilities
 
 #End Region
 
-#Region "Structures"
-	Private Structure SHITEMID
-		Dim cb As Integer
-		Dim abID As Byte
-	End Structure
-
-	Private Structure ITEMIDLIST
-		Dim mkid As SHITEMID
-	End Structure
-
-#End Region
-
 #Region "Enums"
 	Enum SpecialFolders As Short
 		WindowsDesktop = &H0
