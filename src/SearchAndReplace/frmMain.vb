@@ -107,7 +107,7 @@ Partial Friend Class frmMain
 
     Private Sub chkIgnoreCase_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkIgnoreCase.CheckStateChanged
 
-        If chkIgnoreCase.CheckState = 1 Then      'vbChecked
+        If chkIgnoreCase.CheckState = CheckState.Checked Then
             blnIgnoreCase = True
         Else
             blnIgnoreCase = False
@@ -117,7 +117,7 @@ Partial Friend Class frmMain
 
     Private Sub chkAllFiles_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkAllFiles.CheckStateChanged
 
-        If chkAllFiles.CheckState = 0 Then        ' vbunchecked
+        If chkAllFiles.CheckState = CheckState.Unchecked Then
             lblAddMask.Visible = True
             lblMasks.Visible = True
             txtMask.Visible = True
@@ -157,7 +157,7 @@ Partial Friend Class frmMain
         ' (1) and Indeterminate (2) give True.
         blnAllSudirs = (chkSubDir.CheckState)
         ' If the path is not an existing directory, nothing happens and no message is shown. A
-        ' dropped file path (539) ends up here the same way.
+        ' dropped file path (txtPath_DragDrop) ends up here the same way.
         If System.IO.Directory.Exists(txtPath.Text) Then
             txtStatusMessage.Enabled = False
             fraFileMask.Enabled = False
@@ -430,8 +430,8 @@ Partial Friend Class frmMain
             If blnAllFiles Then
 
                 If blnAbortNow Then
-                    ' Jumping to EndFn skips the assignment at 452, so an aborted call returns
-                    ' False.
+                    ' Jumping to EndFn skips the assignment of True at the end, so an aborted
+                    ' call returns False.
                     GoTo EndFn
                 Else
                     Call ReplaceStringInFile(strNextFile)
@@ -602,13 +602,10 @@ EndFn:
     End Sub
 
     Private Sub mnuUpdateMonthly_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuUpdateMonthly.Click
-        Dim Y As Boolean
-        Y = True
-
         ' The menu is toggled first and the new state is then stored. The key path must stay the
         ' same as the one read in frmMain_Load.
         Me.mnuUpdateMonthly.Checked = Not Me.mnuUpdateMonthly.Checked
-        If Me.mnuUpdateMonthly.Checked = Y Then
+        If Me.mnuUpdateMonthly.Checked Then
             RU.SetKeyValue("HKEY_LOCAL_MACHINE\SOFTWARE\ElraVan\" & Replace(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, " ", ""), "CheckForUpdates", "Y")
         Else
             RU.SetKeyValue("HKEY_LOCAL_MACHINE\SOFTWARE\ElraVan\" & Replace(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, " ", ""), "CheckForUpdates", "N")
