@@ -405,10 +405,10 @@ ByVal nSize As Integer) As Integer
                 strFiles = Directory.GetFiles(strPath)
                 ' and add the files
                 For Each strTemp In strFiles
-                    lstAllFiles.Add(CType(strTemp, Object), CType(strTemp, Object))
+                    lstAllFiles.Add(strTemp, strTemp)
                 Next
             Else  ' not a directory, then don't waste my time.
-                lstAllFiles.Add(CType(strPath, Object), CType(strPath, Object))
+                lstAllFiles.Add(strPath, strPath)
             End If
             GetAllFileName = lstAllFiles
         Catch

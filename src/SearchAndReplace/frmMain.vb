@@ -241,7 +241,7 @@ Partial Friend Class frmMain
     Private Sub cmdAdd_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAdd.Click
 
         ' Duplicates are allowed here; PrepareList removes them.
-        lstMasks.Items.Add((txtMask.Text))
+        lstMasks.Items.Add(txtMask.Text)
         txtMask.Text = ""
         cmdAdd.Enabled = False
 
@@ -399,8 +399,8 @@ Partial Friend Class frmMain
 
     Private Sub AddDefaultMasks()
 
-        lstMasks.Items.Add(("*.html"))
-        lstMasks.Items.Add(("*.txt"))
+        lstMasks.Items.Add("*.html")
+        lstMasks.Items.Add("*.txt")
 
     End Sub
 

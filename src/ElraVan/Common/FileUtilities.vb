@@ -618,7 +618,7 @@ Friend Class FileUtilities
 
 			Dim pbytBytes() As Byte = Encoding.GetBytes(p_strDataString)
 			streamFile = System.IO.File.Open(p_strFileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-			streamFile.Write(pbytBytes, 0, CType(pbytBytes.Length, Int32))
+			streamFile.Write(pbytBytes, 0, pbytBytes.Length)
 			streamFile.Close()
 			Return True
 		Catch ex As Exception

@@ -197,7 +197,7 @@ Friend Class frmMain
 			
 			' Counts only the files that were written back successfully, not every file that was
 			' examined.
-			UpdateStatusBar("Updated: " & CStr(m_intUpdatedFiles) & " files.")
+			UpdateStatusBar("Updated: " & m_intUpdatedFiles & " files.")
 			
 		Catch objException As System.Exception
 			MsgBox(objException.Message)
@@ -391,7 +391,7 @@ Friend Class frmMain
 			' Collection.Add throws on a duplicate key, and its keys compare without case, so
 			' "*.TXT" and "*.txt" end up as one entry.
 			If Not m_colMasks.Contains(objMask.mask) Then
-				m_colMasks.Add(objMask, objMask.mask, Nothing, Nothing)
+				m_colMasks.Add(objMask, objMask.mask)
 			End If
 		Next
 		
