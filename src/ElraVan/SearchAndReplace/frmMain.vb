@@ -174,7 +174,7 @@ Friend Class frmMain
             EnableControls(False)
 			
 			' Any state above Unchecked, including Indeterminate, counts as checked.
-			blnSubDirs = (chkSubDir.CheckState > 0)
+			blnSubDirs = (chkSubDir.CheckState > CheckState.Unchecked)
 			
 			' With All Files set, m_colMasks is not read, so it is only rebuilt when masks apply.
 			If m_blnAllFiles = False Then
