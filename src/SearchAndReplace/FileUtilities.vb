@@ -201,11 +201,11 @@ ByVal nSize As Integer) As Integer
     Public Function GetSpecialPath(ByRef CSIDL As Integer) As String
         ClearLastError()
         Dim intRetval As Integer, strBuffer As String
-        Dim uidl As IntPtr
-        intRetval = SHGetSpecialFolderLocation(100, CSIDL, uidl)
+        Dim pidl As IntPtr
+        intRetval = SHGetSpecialFolderLocation(100, CSIDL, pidl)
         If intRetval = NOERROR Then
             strBuffer = Space(512)
-            intRetval = SHGetPathFromIDList(uidl, strBuffer)
+            intRetval = SHGetPathFromIDList(pidl, strBuffer)
             ' The path ends at the first NUL, not at the end of the 512-character buffer.
             GetSpecialPath = Left(strBuffer, InStr(strBuffer, _
               Chr(0)) - 1)
@@ -280,19 +280,19 @@ ByVal nSize As Integer) As Integer
     End Function
 
     ''' <summary>
-    ''' Decodes the last lngN bytes with the ANSI code page. If lngN exceeds the file size the
+    ''' Decodes the last intN bytes with the ANSI code page. If intN exceeds the file size the
     ''' position goes negative, the seek throws and "" is returned.
     ''' </summary>
-    Public Function GetLastBytesFromFile(ByVal strFileName As String, ByVal lngN As Integer) As String
-        Dim bytes(lngN - 1) As Byte
+    Public Function GetLastBytesFromFile(ByVal strFileName As String, ByVal intN As Integer) As String
+        Dim bytes(intN - 1) As Byte
         Dim tmpEncoding As System.Text.Encoding = System.Text.Encoding.Default
         Dim bytesRead As Integer
         Dim FS As FileStream
         Try
             ClearLastError()
             FS = File.Open(strFileName, FileMode.Open, FileAccess.Read)
-            FS.Position = GetFileSize(strFileName) - lngN
-            bytesRead = FS.Read(bytes, 0, lngN)
+            FS.Position = GetFileSize(strFileName) - intN
+            bytesRead = FS.Read(bytes, 0, intN)
             FS.Close()
             GetLastBytesFromFile = tmpEncoding.GetString(bytes)
         Catch
@@ -305,18 +305,18 @@ ByVal nSize As Integer) As Integer
         End Try
     End Function
     ''' <summary>
-    ''' If the file is shorter than lngN the unread bytes stay zero, so the string ends in NULs and
+    ''' If the file is shorter than intN the unread bytes stay zero, so the string ends in NULs and
     ''' a header comparison fails.
     ''' </summary>
-    Public Function GetFirstBytesFromFile(ByVal strFileName As String, ByVal lngN As Integer) As String
-        Dim bytes(lngN - 1) As Byte
+    Public Function GetFirstBytesFromFile(ByVal strFileName As String, ByVal intN As Integer) As String
+        Dim bytes(intN - 1) As Byte
         Dim tmpEncoding As System.Text.Encoding = System.Text.Encoding.Default
         Dim bytesRead As Integer
         Dim FS As FileStream
         Try
             ClearLastError()
             FS = File.Open(strFileName, FileMode.Open, FileAccess.Read)
-            bytesRead = FS.Read(bytes, 0, lngN)
+            bytesRead = FS.Read(bytes, 0, intN)
             FS.Close()
             GetFirstBytesFromFile = tmpEncoding.GetString(bytes)
         Catch
@@ -488,16 +488,16 @@ ByVal nSize As Integer) As Integer
     End Function
 
     ''' <summary>
-    ''' Deletes only when both the modified and the accessed time are older than lngDaysOld days.
+    ''' Deletes only when both the modified and the accessed time are older than intDaysOld days.
     ''' </summary>
-    Public Function DeleteOldFile(ByVal strPath As String, ByVal lngDaysOld As Integer) As Boolean
+    Public Function DeleteOldFile(ByVal strPath As String, ByVal intDaysOld As Integer) As Boolean
         Dim strDate As String
 
         Try
             ClearLastError()
             Dim fiFile As FileInfo
-            ' OA dates count one day as 1.0, so lngDaysOld = 7 moves the cutoff back seven days.
-            strDate = Format(DateTime.FromOADate(Now().ToOADate() - lngDaysOld), cDateFormat)
+            ' OA dates count one day as 1.0, so intDaysOld = 7 moves the cutoff back seven days.
+            strDate = Format(DateTime.FromOADate(Now().ToOADate() - intDaysOld), cDateFormat)
             ' String comparison works because cDateFormat runs from year down to second with fixed
             ' widths, so text order equals time order.
             If GetFileModDate(strPath) < strDate And _

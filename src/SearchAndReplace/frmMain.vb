@@ -32,8 +32,8 @@ Partial Friend Class frmMain
 
     Private colMasks As Collection
 
-    Private lngUpdatedFiles As Integer
-    Private blnAllSudirs As Boolean
+    Private intUpdatedFiles As Integer
+    Private blnAllSubdirs As Boolean
     Private blnAbortNow As Boolean
     Private blnAllFiles As Boolean
     Private blnIgnoreCase As Boolean
@@ -155,7 +155,7 @@ Partial Friend Class frmMain
 
         ' With Option Strict Off, CheckState becomes a Boolean: Unchecked (0) gives False, Checked
         ' (1) and Indeterminate (2) give True.
-        blnAllSudirs = (chkSubDir.CheckState)
+        blnAllSubdirs = (chkSubDir.CheckState)
         ' If the path is not an existing directory, nothing happens and no message is shown. A
         ' dropped file path (txtPath_DragDrop) ends up here the same way.
         If System.IO.Directory.Exists(txtPath.Text) Then
@@ -186,11 +186,11 @@ Partial Friend Class frmMain
             End If
 
 
-            lngUpdatedFiles = 0
+            intUpdatedFiles = 0
             Call ClearStatusText()
             Call AddToStatusText("The following file(s) have been modified:")
             Call ReplaceStringInAllFiles(txtPath.Text)
-            Call UpdateStatusBar("Updated: " & lngUpdatedFiles & " files.")
+            Call UpdateStatusBar("Updated: " & intUpdatedFiles & " files.")
             cmdAbort.Visible = False
             ' Clears the abort flag so the next run does not stop at its first file.
             blnAbortNow = False
@@ -471,7 +471,7 @@ Partial Friend Class frmMain
         Next
 
         'do it to all the subdirs too if necessary
-        If blnAllSudirs Then
+        If blnAllSubdirs Then
 
             strFolders = System.IO.Directory.GetDirectories(strPath)
 
@@ -544,7 +544,7 @@ EndFn:
 
             Try
                 FU.WriteBytesToFile(p_strFileName, strBulk, True)
-                lngUpdatedFiles = lngUpdatedFiles + 1
+                intUpdatedFiles = intUpdatedFiles + 1
 
                 Call AddToStatusText(p_strFileName)
             Catch
@@ -554,7 +554,7 @@ EndFn:
 
         End If
 
-        UpdateStatusBar("Updated: " & lngUpdatedFiles & " files.")
+        UpdateStatusBar("Updated: " & intUpdatedFiles & " files.")
         ' The status bar is cleared after each file. The final count is set by cmdExecute_Click
         ' after the run.
         UpdateStatusBar("")

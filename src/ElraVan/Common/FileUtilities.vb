@@ -119,8 +119,8 @@ Friend Class FileUtilities
 		ClearLastError()
 
 		Dim strPath As String = Space(260)
-		Dim lngReturn As Integer = NativeMethods.GetLongPathName(p_strShort, strPath, Len(strPath))
-		strPath = Left(strPath, lngReturn)
+		Dim intReturn As Integer = NativeMethods.GetLongPathName(p_strShort, strPath, Len(strPath))
+		strPath = Left(strPath, intReturn)
 		Return strPath
 	End Function
 
@@ -128,8 +128,8 @@ Friend Class FileUtilities
 		ClearLastError()
 
 		Dim strPath As String = Space(260)
-		Dim lngReturn As Integer = NativeMethods.GetShortPathName(p_strLong, strPath, Len(strPath))
-		strPath = Left(strPath, lngReturn)
+		Dim intReturn As Integer = NativeMethods.GetShortPathName(p_strLong, strPath, Len(strPath))
+		strPath = Left(strPath, intReturn)
 		Return strPath
 	End Function
 
@@ -248,9 +248,9 @@ Friend Class FileUtilities
 		ClearLastError()
 
 		Dim strPath As String = Space(260)
-		Dim lngReturn As Integer = NativeMethods.GetWindowsDirectory(strPath, Len(strPath))
+		Dim intReturn As Integer = NativeMethods.GetWindowsDirectory(strPath, Len(strPath))
 
-		strPath = UCase(Left(strPath, lngReturn))
+		strPath = UCase(Left(strPath, intReturn))
 		GetWindowsDir = strPath
 	End Function
 
@@ -268,13 +268,13 @@ Friend Class FileUtilities
 		ClearLastError()
 
 		Dim strPath As String
-		Dim idl As IntPtr
+		Dim pidl As IntPtr
 		Dim fResult As Integer
 
-		fResult = NativeMethods.SHGetSpecialFolderLocation(100, p_intCSIDL, idl)
+		fResult = NativeMethods.SHGetSpecialFolderLocation(100, p_intCSIDL, pidl)
 		If fResult = NOERROR Then
 			strPath = Space(512)
-			fResult = NativeMethods.SHGetPathFromIDList(idl, strPath)
+			fResult = NativeMethods.SHGetPathFromIDList(pidl, strPath)
 			Return Left(strPath, InStr(strPath, vbNullChar, CompareMethod.Binary) - 1)
 		Else
 			Return String.Empty

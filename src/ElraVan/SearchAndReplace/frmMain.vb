@@ -404,7 +404,7 @@ Friend Class frmMain
     ''' rewritten is finished first. A folder that cannot be listed throws, and that ends the whole
     ''' run in cmdExecute_Click's handler.
     ''' </summary>
-    Private Sub ReplaceStringInAllFiles(ByVal p_strPath As String, ByVal p_strFrom As String, ByVal p_strFind1 As String, ByVal p_strFind2 As String, ByVal p_strTo As String, ByVal p_ReplaceMode As ReplaceMode, ByVal p_blnAllSudirs As Boolean)
+    Private Sub ReplaceStringInAllFiles(ByVal p_strPath As String, ByVal p_strFrom As String, ByVal p_strFind1 As String, ByVal p_strFind2 As String, ByVal p_strTo As String, ByVal p_ReplaceMode As ReplaceMode, ByVal p_blnAllSubdirs As Boolean)
 
         Dim strFile As String
         Dim intCount As Integer
@@ -442,7 +442,7 @@ Friend Class frmMain
             System.Windows.Forms.Application.DoEvents()
         Next
 
-        If p_blnAllSudirs Then
+        If p_blnAllSubdirs Then
 
             strDirectories = System.IO.Directory.GetDirectories(p_strPath)
 
@@ -450,7 +450,7 @@ Friend Class frmMain
                 If m_blnAbortNow Then
                     Exit Sub
                 End If
-                ReplaceStringInAllFiles(strDirectory, p_strFrom, p_strFind1, p_strFind2, p_strTo, p_ReplaceMode, p_blnAllSudirs)
+                ReplaceStringInAllFiles(strDirectory, p_strFrom, p_strFind1, p_strFind2, p_strTo, p_ReplaceMode, p_blnAllSubdirs)
                 System.Windows.Forms.Application.DoEvents()
             Next
 
